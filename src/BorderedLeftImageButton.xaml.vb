@@ -223,7 +223,7 @@ Partial Public Class LeftImageButton
 
     Private Sub MyVisibleChanged(sender As Object, e As DependencyPropertyChangedEventArgs)
         'the whole point of this is to notify the container this user control is in of the change
-        RaiseEvent BtnVisiblityChanged(sender, e.NewValue)
+        RaiseEvent BtnVisiblityChanged(sender, If(CBool(e.NewValue), Visibility.Visible, Visibility.Collapsed))
     End Sub
 
     Public Event BtnDisabled As KHBtn.BtnDisabledEventHandler Implements KHBtn.BtnDisabled
