@@ -226,6 +226,6 @@ Partial Public Class LeftImageButton
         RaiseEvent BtnVisiblityChanged(sender, If(CBool(e.NewValue), Visibility.Visible, Visibility.Collapsed))
     End Sub
 
-    Public Event BtnDisabled As KHBtn.BtnDisabledEventHandler Implements KHBtn.BtnDisabled
-    Public Event BtnVisiblityChanged As KHBtn.BtnVisiblityChangedEventHandler Implements KHBtn.BtnVisiblityChanged
+    Public Event BtnDisabled(oBtn As Object) Implements KHBtn.BtnDisabled
+    Public Event BtnVisiblityChanged(oBtn As Object, oVis As Visibility) Implements KHBtn.BtnVisiblityChanged
 End Class

@@ -5,8 +5,7 @@ Imports System.Windows.Media
 Public Class ImageCaptionButton
     Implements KHBtn
 
-    Public Delegate Sub ClickEventHandler(sender As Object, e As RoutedEventArgs)
-    Public Event Click As ClickEventHandler
+    Public Event Click(sender As Object, e As RoutedEventArgs)
     Private mbIsDisabled As Boolean = False
     Private msDisabledTooltip As String
     Private msEnabledTooltip As String
