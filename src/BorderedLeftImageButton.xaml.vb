@@ -179,8 +179,7 @@ Partial Public Class LeftImageButton
         If mbIsDisabled Then Exit Sub
         Try
             lblCaption.FontWeight = FontWeights.Bold
-            Dim b As New System.Windows.Media.BrushConverter()
-            bdrBtn.Background = DirectCast(b.ConvertFromString("#FFE0E8FF"), System.Windows.Media.Brush)
+            bdrBtn.Background = New System.Windows.Media.BrushConverter().ConvertFromString("#FFE0E8FF")
         Catch ex As Exception
 
         End Try
